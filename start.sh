@@ -10,7 +10,7 @@ dotnet build -v q -nologo -o $run/sqlserver stubs/SqlServer/SqlServer.vbproj
 rm -rf /tmp/*-temp-aspnet-*
 dotnet $run/sqlserver/SqlServer.dll src/App_Data/ActData.sql "$@" > $run/sqlserver.log 2>&1 &
 echo $! > $run/sqlserver.pid
-PATH=$root/stubs:$PATH MONO_IOMAP=all fastcgi-mono-server4 --applications=/:$root/src --socket=tcp:127.0.0.1:9000 > $run/fastcgi.log 2>&1 &
+PATH=$root/stubs:$PATH fastcgi-mono-server4 --applications=/:$root/src --socket=tcp:127.0.0.1:9000 > $run/fastcgi.log 2>&1 &
 echo $! > $run/fastcgi.pid
 cat > $run/nginx.conf <<CONF
 daemon off;
@@ -31,4 +31,4 @@ for i in $(seq 60); do
   case $(curl -s -o /dev/null -w "%{http_code}" http://127.0.0.1:8080/WebForm1.aspx) in 000|502) ;; *) exit 0 ;; esac
   sleep 2
 done
-echo "the site did not answer" >&2; exit 1
+echo "the site did not answer" >&2; tail -n 20 $run/*.log >&2; exit 1

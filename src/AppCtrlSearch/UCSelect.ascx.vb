@@ -55,6 +55,7 @@ Namespace Global.AppCtrlSearch
         End Property
 
         Private Sub MoveItems(ByVal parFrom As ListBox, ByVal parTo As ListBox)
+            If Not parFrom.Enabled Then Return
             For Each li As ListItem In New ArrayList(parFrom.Items)
                 If li.Selected Then
                     li.Selected = False
