@@ -42,9 +42,8 @@ Module Program
                             Send(s, New Byte() {0, 0, 11, 0, 6, 1, 0, 17, 0, 1, 255, 16, 0, 16, 0, 0, 0, 2})
                         Case &H10 ' LOGIN7: credentials are not checked
                             Send(s, Tokens(Sub(w)
-                                               Dim name = Encoding.Unicode.GetBytes("SqlServer")
-                                               w.Write(CByte(&HAD)) : w.Write(CUShort(10 + name.Length)) : w.Write(CByte(1))
-                                               w.Write(New Byte() {&H74, 0, 0, 4, CByte(name.Length \ 2)}) : w.Write(name) : w.Write(New Byte() {16, 0, 0, 0})
+                                               w.Write(CByte(&HAD)) : w.Write(CUShort(10 + 2 * "SqlServer".Length)) : w.Write(New Byte() {1, &H74, 0, 0, 4})
+                                               WriteText(w, "SqlServer", False) : w.Write(New Byte() {16, 0, 0, 0})
                                                w.Write(New Byte() {&HE3, 8, 0, 7, 5, 9, 4, &HD0, 0, &H34, 0})
                                                WriteDone(w, 0, 0)
                                            End Sub))
