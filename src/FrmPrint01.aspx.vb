@@ -21,10 +21,10 @@ Partial Class FrmPrint01
         intDefMonth = CInt(Session("Default_Month"))
         strDefDepCode = CStr(Session("Default_UnitNo"))
 
-        objUCSelect = CType(CObj(Me.UCSelect), AppCtrlSearch.UCSelect)
-        objUCOrder = CType(CObj(Me.UCOrder), AppCtrlSearch.UCSelect)
-        objUCGroup = CType(CObj(Me.UCGroup), AppCtrlSearch.UCSelect)
-        objUCWhere = CType(CObj(Me.UCWhere), AppCtrlSearch.UCWhere)
+        objUCSelect = CType(Me.UCSelect, AppCtrlSearch.UCSelect)
+        objUCOrder = CType(Me.UCOrder, AppCtrlSearch.UCSelect)
+        objUCGroup = CType(Me.UCGroup, AppCtrlSearch.UCSelect)
+        objUCWhere = CType(Me.UCWhere, AppCtrlSearch.UCWhere)
 
 
         strMenuID = Request.QueryString("MenuID")
