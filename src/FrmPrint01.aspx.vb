@@ -175,7 +175,7 @@ Partial Class FrmPrint01
     Protected Sub GridView1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles GridView1.SelectedIndexChanged
     End Sub
 
-    Private Sub SetGridColForamt(ByRef parGrid As GridView, ByVal parDT As DataTable)
+    Private Sub SetGridColFormat(ByRef parGrid As GridView, ByVal parDT As DataTable)
     End Sub
 
     Private Function ArrayToDataTable(ByVal parArrayData() As String) As DataTable
